@@ -204,24 +204,24 @@ Public Class _DraleDor
 
         '===========================================
         '======= expenses by the month ========
-        Dim RentPayments As Double = Val(Rent.Text)
-        ' Val reads only the leading number and gives 0 for text with none, so "1,200" counts as 1
-        ' and a blank box counts as 0.
-        Dim CarPayments As Double = Val(Car.Text)
-        Dim GasPayments As Double = Val(Gas.Text)
-        Dim CarInsPayments As Double = Val(CarIns.Text)
-        Dim CablePayments As Double = Val(Cable.Text)
-        Dim RentElecPayments As Double = Val(RentElec.Text)
-        Dim CCardsPayments As Double = Val(CCards.Text)
-        Dim FoodPayments As Double = Val(Food.Text)
-        Dim PersonalPayments As Double = Val(Personal.Text)
-        Dim RentHeatPayments As Double = Val(RentHeat.Text)
-        Dim MiscPayments As Double = Val(Misc.Text)
-        Dim PhonePayments As Double = Val(Phone.Text)
-        Dim HouseElecPayments As Double = Val(HouseElec.Text)
-        Dim HouseHeatPayments As Double = Val(HouseHeat.Text)
-        Dim HomeInsPayments As Double = Val(HomeIns.Text)
-        Dim AssFeesPayments As Double = Val(AssFees.Text)
+        Dim RentPayments As Double = ValAmount(Rent.Text)
+        ' ValAmount drops dollar signs and thousands separators before Val reads the number, so
+        ' "$1,200" counts as 1200 and a blank box counts as 0.
+        Dim CarPayments As Double = ValAmount(Car.Text)
+        Dim GasPayments As Double = ValAmount(Gas.Text)
+        Dim CarInsPayments As Double = ValAmount(CarIns.Text)
+        Dim CablePayments As Double = ValAmount(Cable.Text)
+        Dim RentElecPayments As Double = ValAmount(RentElec.Text)
+        Dim CCardsPayments As Double = ValAmount(CCards.Text)
+        Dim FoodPayments As Double = ValAmount(Food.Text)
+        Dim PersonalPayments As Double = ValAmount(Personal.Text)
+        Dim RentHeatPayments As Double = ValAmount(RentHeat.Text)
+        Dim MiscPayments As Double = ValAmount(Misc.Text)
+        Dim PhonePayments As Double = ValAmount(Phone.Text)
+        Dim HouseElecPayments As Double = ValAmount(HouseElec.Text)
+        Dim HouseHeatPayments As Double = ValAmount(HouseHeat.Text)
+        Dim HomeInsPayments As Double = ValAmount(HomeIns.Text)
+        Dim AssFeesPayments As Double = ValAmount(AssFees.Text)
         '===========================================
 
 
@@ -234,15 +234,15 @@ Public Class _DraleDor
 
         '===========================================
         '================ Deductions from pay ======
-        Dim YearlySalary As Double = Val(Salary.Text)
+        Dim YearlySalary As Double = ValAmount(Salary.Text)
 
         'calculate some deductions you pay by the peroid
-        Dim FedTax As Double = Val(Ded_FedTax.Text)
-        Dim Medicare As Double = Val(Ded_Medicare.Text)
-        Dim FourOK As Double = Val(Ded_401K.Text)
-        Dim Social As Double = Val(Ded_Social.Text)
-        Dim Health As Double = Val(Ded_Health.Text)
-        Dim LocalTaxAmt As Double = Val(LocalTax.Text)
+        Dim FedTax As Double = ValAmount(Ded_FedTax.Text)
+        Dim Medicare As Double = ValAmount(Ded_Medicare.Text)
+        Dim FourOK As Double = ValAmount(Ded_401K.Text)
+        Dim Social As Double = ValAmount(Ded_Social.Text)
+        Dim Health As Double = ValAmount(Ded_Health.Text)
+        Dim LocalTaxAmt As Double = ValAmount(LocalTax.Text)
 
         Dim TotalDeductions As Double = FedTax + Medicare + FourOK + Social + Health + LocalTaxAmt
         ' Format returns a string that is converted back, so the paycheck is rounded to cents. For
@@ -252,11 +252,11 @@ Public Class _DraleDor
 
         '===========================================
         '========== figure out mortgage payments - own =====
-        Dim PropertyTaxAmt As Double = Val(PropertyTax.Text)
-        Dim Loan As Double = Val(HomePrice.Text)
+        Dim PropertyTaxAmt As Double = ValAmount(PropertyTax.Text)
+        Dim Loan As Double = ValAmount(HomePrice.Text)
         Dim TermMonths As Double = (Val(Terms.Text)) * 12
 
-        Dim DownPaymentAmt As Double = Val(DownPayment.Text)
+        Dim DownPaymentAmt As Double = ValAmount(DownPayment.Text)
         Dim TotalLoan As Double = Loan - DownPaymentAmt
 
         '= call own payment ====
@@ -267,12 +267,19 @@ Public Class _DraleDor
         Dim TotalLoanAmt As Double = TotalLoan
         ' Standard amortization payment P·r(1+r)^n / ((1+r)^n − 1). For example, 200000 at 6% over
         ' 30 years gives r = 0.005 and n = 360, so about 1199.10 a month. A rate or term of 0
-        ' makes the denominator zero.
+        ' makes the denominator zero, so that case is worked out after the balance below.
         Dim fl_PayPerPeriod As Double = Format(((TotalLoanAmt * (IntRate * (1 + IntRate) ^ TotalMonths)) / ((1 + IntRate) ^ TotalMonths - 1)), "0.00")
 
         ' By the amortization balance formula, this is the loan balance left after the first 12
         ' payments, not an interest figure.
         Dim TotInterest As Double = ((TotalLoanAmt * ((1 + IntRate) ^ TotalMonths - (1 + IntRate) ^ 12)) / ((1 + IntRate) ^ TotalMonths - 1))
+        ' With no rate the loan is repaid in equal parts and bears no interest; with no term there
+        ' is no payment.
+        If IntRate = 0 Or TotalMonths = 0 Then
+            fl_PayPerPeriod = 0
+            If TotalMonths > 0 Then fl_PayPerPeriod = Format((TotalLoanAmt / TotalMonths), "0.00")
+            TotInterest = (TotalLoanAmt - (fl_PayPerPeriod * 12))
+        End If
 
         ' Twelve payments minus the principal repaid in year one (loan minus the balance left),
         ' which gives the first year's interest.
@@ -293,9 +300,10 @@ Public Class _DraleDor
 
         Dim FedTaxRefund As Double
         ' Cases are checked in order and their bounds overlap, so a value on a boundary such as
-        ' 31850 takes the lower bracket. Values below 7825, including negatives, match no Case and
-        ' leave this at 0.
+        ' 31850 takes the lower bracket. Negative values match no Case and leave this at 0.
         Select Case TValue
+            Case 0 To 7825
+                FedTaxRefund = ((TValue / 100) * 10)
             Case 7825 To 31850
                 ' Each base equals the previous bracket's result at its top: 782.5 + (31850 −
                 ' 7825) × 0.15 = 4386.25, which is the next base.
@@ -329,6 +337,8 @@ Public Class _DraleDor
         ' Same bracket table as the owner case above. Both tables must be changed together or the
         ' two columns stop being comparable.
         Select Case TRent
+            Case 0 To 7825
+                FedTaxRentRefund = ((TRent / 100) * 10)
             Case 7825 To 31850
                 FedTaxRentRefund = 782.5 + (((TRent - 7825) / 100) * 15)
             Case 31850 To 77100
@@ -367,6 +377,11 @@ Public Class _DraleDor
         ResultsRent.Text = (ResultsRent.Text & "<hr /> Savings per month  (after taxes): <span style=""font-size: 16px""><strong>" & Format$(((Paycheck * PayPeriod / 12) - (TotalCostRent + 0) + (RentSave / 12)), "c") & "</strong></span>")
 
     End Sub
+
+    ' Val stops at a dollar sign or a thousands separator, so both are dropped from an amount first.
+    Private Shared Function ValAmount(ByVal Amount As String) As Double
+        Return Val(Amount.Replace("$", "").Replace(",", ""))
+    End Function
 
     Protected Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreRender
 

@@ -79,6 +79,16 @@ Public Class PageTests
         Dim refund = Calculate("Salary=52000&Paid=26&Ded_FedTax=400&HomePrice=200000&InterestRate=6&Terms=30&PropertyTax=2400")
         Assert.Contains("Pay Check: $1,600.00<BR/>Total Expenses: $1,399.10 ($1,399.10 mortgage/tax)<BR/>Your Tax Refund will be $5,409.54", refund)
         Assert.Contains("Total Expenses : $0.00<BR/>Your Tax Refund will be $2,313.75", refund)
+
+        ' No loan and a taxable value under 7825: no mortgage, and the lowest bracket's 10 percent.
+        Dim low = Calculate("Salary=10000&Paid=12&Ded_FedTax=50&Rent=500")
+        Assert.Contains("Total Expenses: $0.00 ($0.00 mortgage/tax)<BR/>You will owe IRS ($60.00)", low)
+        Assert.Contains("Total Expenses : $500.00<BR/>Your Tax Refund will be $135.00", low)
+
+        ' Amounts typed with dollar signs and thousands separators, and a loan with no rate.
+        Dim typed = Calculate("Salary=$52,000&Paid=26&Ded_FedTax=150&Rent=$1,000&HomePrice=200,000&Terms=30&PropertyTax=2,400")
+        Assert.Contains("Pay Check: $1,850.00<BR/>Total Expenses: $755.56 ($755.56 mortgage/tax)<BR/>You will owe IRS ($4,073.75)", typed)
+        Assert.Contains("Total Expenses : $1,000.00<BR/>You will owe IRS ($4,186.25)", typed)
     End Sub
 
     <Theory>
