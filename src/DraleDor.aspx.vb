@@ -262,28 +262,25 @@ Public Class _DraleDor
         '= call own payment ====
         'Calculate Monthly Payment
         Dim MonthlyRate As Double = (Val(InterestRate.Text) / 100) / 12
-        Dim IntRate As Double = MonthlyRate
-        Dim TotalMonths As Double = TermMonths
-        Dim TotalLoanAmt As Double = TotalLoan
         ' Standard amortization payment P·r(1+r)^n / ((1+r)^n − 1). For example, 200000 at 6% over
         ' 30 years gives r = 0.005 and n = 360, so about 1199.10 a month. A rate or term of 0
         ' makes the denominator zero, so that case is worked out after the balance below.
-        Dim fl_PayPerPeriod As Double = Format(((TotalLoanAmt * (IntRate * (1 + IntRate) ^ TotalMonths)) / ((1 + IntRate) ^ TotalMonths - 1)), "0.00")
+        Dim fl_PayPerPeriod As Double = Format(((TotalLoan * (MonthlyRate * (1 + MonthlyRate) ^ TermMonths)) / ((1 + MonthlyRate) ^ TermMonths - 1)), "0.00")
 
         ' By the amortization balance formula, this is the loan balance left after the first 12
         ' payments, not an interest figure.
-        Dim TotInterest As Double = ((TotalLoanAmt * ((1 + IntRate) ^ TotalMonths - (1 + IntRate) ^ 12)) / ((1 + IntRate) ^ TotalMonths - 1))
+        Dim TotInterest As Double = ((TotalLoan * ((1 + MonthlyRate) ^ TermMonths - (1 + MonthlyRate) ^ 12)) / ((1 + MonthlyRate) ^ TermMonths - 1))
         ' With no rate the loan is repaid in equal parts and bears no interest; with no term there
         ' is no payment.
-        If IntRate = 0 Or TotalMonths = 0 Then
+        If MonthlyRate = 0 Or TermMonths = 0 Then
             fl_PayPerPeriod = 0
-            If TotalMonths > 0 Then fl_PayPerPeriod = Format((TotalLoanAmt / TotalMonths), "0.00")
-            TotInterest = (TotalLoanAmt - (fl_PayPerPeriod * 12))
+            If TermMonths > 0 Then fl_PayPerPeriod = Format((TotalLoan / TermMonths), "0.00")
+            TotInterest = (TotalLoan - (fl_PayPerPeriod * 12))
         End If
 
         ' Twelve payments minus the principal repaid in year one (loan minus the balance left),
         ' which gives the first year's interest.
-        Dim TotalInterest As Double = ((fl_PayPerPeriod * 12) - (TotalLoanAmt - TotInterest))
+        Dim TotalInterest As Double = ((fl_PayPerPeriod * 12) - (TotalLoan - TotInterest))
 
         ' PropertyTax is taken as a yearly amount, so one twelfth is added to the monthly loan
         ' payment.
