@@ -269,18 +269,18 @@ Public Class _DraleDor
 
         ' By the amortization balance formula, this is the loan balance left after the first 12
         ' payments, not an interest figure.
-        Dim TotInterest As Double = ((TotalLoan * ((1 + MonthlyRate) ^ TermMonths - (1 + MonthlyRate) ^ 12)) / ((1 + MonthlyRate) ^ TermMonths - 1))
+        Dim BalanceAfterYear As Double = ((TotalLoan * ((1 + MonthlyRate) ^ TermMonths - (1 + MonthlyRate) ^ 12)) / ((1 + MonthlyRate) ^ TermMonths - 1))
         ' With no rate the loan is repaid in equal parts and bears no interest; with no term there
         ' is no payment.
         If MonthlyRate = 0 Or TermMonths = 0 Then
             fl_PayPerPeriod = 0
             If TermMonths > 0 Then fl_PayPerPeriod = Format((TotalLoan / TermMonths), "0.00")
-            TotInterest = (TotalLoan - (fl_PayPerPeriod * 12))
+            BalanceAfterYear = (TotalLoan - (fl_PayPerPeriod * 12))
         End If
 
         ' Twelve payments minus the principal repaid in year one (loan minus the balance left),
         ' which gives the first year's interest.
-        Dim TotalInterest As Double = ((fl_PayPerPeriod * 12) - (TotalLoan - TotInterest))
+        Dim TotalInterest As Double = ((fl_PayPerPeriod * 12) - (TotalLoan - BalanceAfterYear))
 
         ' PropertyTax is taken as a yearly amount, so one twelfth is added to the monthly loan
         ' payment.
