@@ -291,9 +291,9 @@ Public Class _DraleDor
         Dim PerExempt As Double = (FedTax * PayPeriod)
         ' Yearly deductions for the owner: first-year interest, yearly property tax, per-check
         ' local tax, health and 401K multiplied by checks per year, plus a fixed 3400.
-        Dim TotalDefuct As Double = (TotalInterest + PropertyTaxAmt + (LocalTaxAmt * PayPeriod) + (Health * PayPeriod) + (FourOK * PayPeriod) + 3400)
+        Dim TotalDeduct As Double = (TotalInterest + PropertyTaxAmt + (LocalTaxAmt * PayPeriod) + (Health * PayPeriod) + (FourOK * PayPeriod) + 3400)
 
-        Dim TValue As Double = (YearlySalary - TotalDefuct) ' Taxible Value
+        Dim TValue As Double = (YearlySalary - TotalDeduct) ' Taxible Value
 
         Dim FedTaxRefund As Double
         ' Cases are checked in order and their bounds overlap, so a value on a boundary such as
@@ -327,8 +327,8 @@ Public Class _DraleDor
         End If
         '########################################################
         '=== tax savings on $$$$ Rent - NO Mortgage, NO Property Tax, NO Insurance, NO Tax Benefits - All Tax ===
-        Dim TotalDefuctRent As Double = ((LocalTaxAmt * PayPeriod) + (Health * PayPeriod) + (FourOK * PayPeriod) + 5350)
-        Dim TRent As Double = (YearlySalary - TotalDefuctRent) ' Taxible Value
+        Dim TotalDeductRent As Double = ((LocalTaxAmt * PayPeriod) + (Health * PayPeriod) + (FourOK * PayPeriod) + 5350)
+        Dim TRent As Double = (YearlySalary - TotalDeductRent) ' Taxible Value
 
         Dim FedTaxRentRefund As Double
         ' Same bracket table as the owner case above. Both tables must be changed together or the
