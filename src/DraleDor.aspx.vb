@@ -288,7 +288,7 @@ Public Class _DraleDor
 
         '========================================
         '=== tax savings on $$$$ on a married filing jointly with 2 dependents - Own ===
-        Dim PerExempt As Double = (FedTax * PayPeriod)
+        Dim FedTaxWithheld As Double = (FedTax * PayPeriod)
         ' Yearly deductions for the owner: first-year interest, yearly property tax, per-check
         ' local tax, health and 401K multiplied by checks per year, plus a fixed 3400.
         Dim TotalDeduct As Double = (TotalInterest + PropertyTaxAmt + (LocalTaxAmt * PayPeriod) + (Health * PayPeriod) + (FourOK * PayPeriod) + 3400)
@@ -317,7 +317,7 @@ Public Class _DraleDor
 
         ' Withheld minus computed tax. A positive value is shown as a refund, and zero or below is
         ' shown as owed.
-        Dim TaxSave As Double = Format((PerExempt - FedTaxRefund), "0.00")
+        Dim TaxSave As Double = Format((FedTaxWithheld - FedTaxRefund), "0.00")
 
         Dim BackText As String
         If TaxSave > 0 Then
@@ -348,7 +348,7 @@ Public Class _DraleDor
                 FedTaxRentRefund = 101469.25 + (((TRent - 349700) / 100) * 35)
         End Select
 
-        Dim RentSave As Double = Format((PerExempt - FedTaxRentRefund), "0.00")
+        Dim RentSave As Double = Format((FedTaxWithheld - FedTaxRentRefund), "0.00")
 
         Dim BackTextRent As String
         If RentSave > 0 Then
