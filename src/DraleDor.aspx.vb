@@ -295,29 +295,29 @@ Public Class _DraleDor
 
         Dim TValue As Double = (YearlySalary - TotalDeduct) ' Taxible Value
 
-        Dim FedTaxRefund As Double
+        Dim FedTaxDue As Double
         ' Cases are checked in order and their bounds overlap, so a value on a boundary such as
         ' 31850 takes the lower bracket. Negative values match no Case and leave this at 0.
         Select Case TValue
             Case 0 To 7825
-                FedTaxRefund = ((TValue / 100) * 10)
+                FedTaxDue = ((TValue / 100) * 10)
             Case 7825 To 31850
                 ' Each base equals the previous bracket's result at its top: 782.5 + (31850 −
                 ' 7825) × 0.15 = 4386.25, which is the next base.
-                FedTaxRefund = 782.5 + (((TValue - 7825) / 100) * 15)
+                FedTaxDue = 782.5 + (((TValue - 7825) / 100) * 15)
             Case 31850 To 77100
-                FedTaxRefund = 4386.25 + (((TValue - 31850) / 100) * 25)
+                FedTaxDue = 4386.25 + (((TValue - 31850) / 100) * 25)
             Case 77100 To 160850
-                FedTaxRefund = 15698.75 + (((TValue - 77100) / 100) * 28)
+                FedTaxDue = 15698.75 + (((TValue - 77100) / 100) * 28)
             Case 160850 To 349700
-                FedTaxRefund = 39148.75 + (((TValue - 160850) / 100) * 33)
+                FedTaxDue = 39148.75 + (((TValue - 160850) / 100) * 33)
             Case 349700 To 9999999999999999
-                FedTaxRefund = 101469.25 + (((TValue - 349700) / 100) * 35)
+                FedTaxDue = 101469.25 + (((TValue - 349700) / 100) * 35)
         End Select
 
         ' Withheld minus computed tax. A positive value is shown as a refund, and zero or below is
         ' shown as owed.
-        Dim TaxSave As Double = Format((FedTaxWithheld - FedTaxRefund), "0.00")
+        Dim TaxSave As Double = Format((FedTaxWithheld - FedTaxDue), "0.00")
 
         Dim BackText As String
         If TaxSave > 0 Then
@@ -330,25 +330,25 @@ Public Class _DraleDor
         Dim TotalDeductRent As Double = ((LocalTaxAmt * PayPeriod) + (Health * PayPeriod) + (FourOK * PayPeriod) + 5350)
         Dim TRent As Double = (YearlySalary - TotalDeductRent) ' Taxible Value
 
-        Dim FedTaxRentRefund As Double
+        Dim FedTaxRentDue As Double
         ' Same bracket table as the owner case above. Both tables must be changed together or the
         ' two columns stop being comparable.
         Select Case TRent
             Case 0 To 7825
-                FedTaxRentRefund = ((TRent / 100) * 10)
+                FedTaxRentDue = ((TRent / 100) * 10)
             Case 7825 To 31850
-                FedTaxRentRefund = 782.5 + (((TRent - 7825) / 100) * 15)
+                FedTaxRentDue = 782.5 + (((TRent - 7825) / 100) * 15)
             Case 31850 To 77100
-                FedTaxRentRefund = 4386.25 + (((TRent - 31850) / 100) * 25)
+                FedTaxRentDue = 4386.25 + (((TRent - 31850) / 100) * 25)
             Case 77100 To 160850
-                FedTaxRentRefund = 15698.75 + (((TRent - 77100) / 100) * 28)
+                FedTaxRentDue = 15698.75 + (((TRent - 77100) / 100) * 28)
             Case 160850 To 349700
-                FedTaxRentRefund = 39148.75 + (((TRent - 160850) / 100) * 33)
+                FedTaxRentDue = 39148.75 + (((TRent - 160850) / 100) * 33)
             Case 349700 To 9999999999999999
-                FedTaxRentRefund = 101469.25 + (((TRent - 349700) / 100) * 35)
+                FedTaxRentDue = 101469.25 + (((TRent - 349700) / 100) * 35)
         End Select
 
-        Dim RentSave As Double = Format((FedTaxWithheld - FedTaxRentRefund), "0.00")
+        Dim RentSave As Double = Format((FedTaxWithheld - FedTaxRentDue), "0.00")
 
         Dim BackTextRent As String
         If RentSave > 0 Then
